@@ -1,0 +1,2 @@
+SITE ""Roads""
+UTIL ""Water""
