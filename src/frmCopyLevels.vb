@@ -143,7 +143,7 @@ ErrorHandler:
             ' is being walked.
             For Each item In x
                 'Add item to listbox2 and remove from listbox1
-                ListBox2.Items.Add(ListBox1.SelectedItem)
+                ListBox2.Items.Add(item)
                 ListBox1.Items.Remove(item)
             Next
         End If
@@ -158,7 +158,7 @@ ErrorHandler:
             Dim x As System.Collections.Generic.List(Of Object) = ListBox2.SelectedItems().Cast(Of Object).ToList()
             For Each item In x
                 'Add item to listbox1 and remove from listbox2
-                ListBox1.Items.Add(ListBox2.SelectedItem)
+                ListBox1.Items.Add(item)
                 ListBox2.Items.Remove(item)
             Next
         End If

@@ -110,19 +110,22 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub AddAndRemoveMoveTheChosenEntriesOrAskForOne()
-        Dim window = Start("a.dgn|Default|A|Walls,Doors")
+    Public Sub AddAndRemoveMoveExactlyTheChosenEntriesOrAskForOne()
+        Dim window = Start("a.dgn|Default|A|Bb,Cc,Dd,Ee")
         Click(window, "PictureBox1")
         Click(window, "PictureBox2")
         Assert.Equal({"Please select a level", "Please select a level"}, Messages)
-        List(window, "ListBox1").SetSelected(4, True)
+        For Each i In {4, 5, 7}
+            List(window, "ListBox1").SetSelected(i, True)
+        Next
         Click(window, "PictureBox1")
-        Assert.Equal(Header.Concat({"A """"Walls"""""}), Items(window, "ListBox1"))
-        Assert.Equal({"A """"Doors"""""}, Items(window, "ListBox2"))
+        Assert.Equal(Header.Concat({"A """"Dd"""""}), Items(window, "ListBox1"))
+        Assert.Equal({"A """"Bb""""", "A """"Cc""""", "A """"Ee"""""}, Items(window, "ListBox2"))
         List(window, "ListBox2").SetSelected(0, True)
+        List(window, "ListBox2").SetSelected(2, True)
         Click(window, "PictureBox2")
-        Assert.Equal(Header.Concat({"A """"Walls""""", "A """"Doors"""""}), Items(window, "ListBox1"))
-        Assert.Empty(Items(window, "ListBox2"))
+        Assert.Equal(Header.Concat({"A """"Dd""""", "A """"Bb""""", "A """"Ee"""""}), Items(window, "ListBox1"))
+        Assert.Equal({"A """"Cc"""""}, Items(window, "ListBox2"))
     End Sub
 
     <Fact>
