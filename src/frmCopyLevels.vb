@@ -171,6 +171,28 @@ ErrorHandler:
 
     End Sub
 
+    Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
+        If ListBox2.Items.Count < 1 Then
+            MsgBox("You must first select levels to process")
+            Return
+        End If
+
+        'WRITES THE LEVELS TO PROCESS TO THE TEXT FILE, ONE A LINE
+        IO.File.WriteAllLines(oFilePath2 & "LevelList.mll", ListBox2.Items.Cast(Of String))
+    End Sub
+
+    Private Sub cmdImport_Click(sender As Object, e As EventArgs) Handles cmdImport.Click
+        If Not FileIO.FileSystem.FileExists(oFilePath2 & "LevelList.mll") Then
+            MsgBox("The level list " & oFilePath2 & "LevelList.mll was not found.")
+            Return
+        End If
+
+        'ADDS EACH LEVEL OF THE TEXT FILE TO THE LEVELS TO PROCESS
+        For Each LevelSelected In IO.File.ReadAllLines(oFilePath2 & "LevelList.mll")
+            If LevelSelected <> "" Then ListBox2.Items.Add(LevelSelected)
+        Next
+    End Sub
+
     ''' <summary>
     ''' Order matters: reference levels off, chosen levels on, fence the design, turn reference
     ''' levels back on, then file the design.

@@ -156,4 +156,17 @@ Public Class JobTests
             point, "SendCommand FileDesign", "SendCommand CHOOSE ELEMENT", "StartDefaultCommand"},
             History.ToString().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries))
     End Sub
+
+    <Fact>
+    Public Sub SavedLevelsAreImportedIntoANewWindow()
+        Dim window = Start()
+        Click(window, "cmdImport")
+        Click(window, "cmdSave")
+        Assert.Equal({"The level list " & Path.Combine(DesignFolder, "LevelList.mll") & " was not found.", "You must first select levels to process"}, Messages)
+        List(window, "ListBox2").Items.AddRange({"A """"Walls""""", "B """"Roads"""""})
+        Click(window, "cmdSave")
+        window = Start()
+        Click(window, "cmdImport")
+        Assert.Equal({"A """"Walls""""", "B """"Roads"""""}, Items(window, "ListBox2"))
+    End Sub
 End Class
