@@ -182,13 +182,14 @@ ErrorHandler:
     End Sub
 
     Private Sub cmdImport_Click(sender As Object, e As EventArgs) Handles cmdImport.Click
-        If Not FileIO.FileSystem.FileExists(oFilePath2 & "LevelList.mll") Then
-            MsgBox("The level list " & oFilePath2 & "LevelList.mll was not found.")
+        Dim LevelList As String = oFilePath2 & "LevelList.mll"
+        If Not FileIO.FileSystem.FileExists(LevelList) Then
+            MsgBox("The level list " & LevelList & " was not found.")
             Return
         End If
 
         'ADDS EACH LEVEL OF THE TEXT FILE TO THE LEVELS TO PROCESS
-        For Each LevelSelected In IO.File.ReadAllLines(oFilePath2 & "LevelList.mll")
+        For Each LevelSelected In IO.File.ReadAllLines(LevelList)
             If LevelSelected <> "" Then ListBox2.Items.Add(LevelSelected)
         Next
     End Sub
