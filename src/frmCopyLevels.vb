@@ -118,7 +118,7 @@ Public Class frmCopyLevels
 ErrorHandler:
 
         ' Error 9 adds the missing-reference lines and carries on. Any other error number ends the
-        ' routine without a message.
+        ' routine with its message.
         Select Case Err.Number
 
             Case 58
@@ -127,6 +127,8 @@ ErrorHandler:
                 ListBox1.Items.Add("Missing Reference")
                 ListBox1.Items.Add("No Levels Found")
                 Resume Next
+            Case Else
+                MsgBox(Err.Description, MsgBoxStyle.Critical)
         End Select
 
 
@@ -205,7 +207,7 @@ ErrorHandler:
         Dim LevelSelected As String
         Dim AvailableLevels As New Collection
 
-        If ListBox1.Items.Count < 1 Then
+        If ComApp.ActiveModelReference.Attachments.Count < 1 Then
             MsgBox("There are no reference files attached to this design file.")
             Return
         End If
@@ -223,9 +225,6 @@ ErrorHandler:
                 ComApp.CadInputQueue.SendCommand("LEVEL SET DISPLAY ON file:" + LevelSelected)
                 ' offset has not been assigned yet, so the point goes to the origin.
                 ComApp.CadInputQueue.SendDataPoint(offset)
-                ' Each processed entry is replaced by "On". Later passes over ListBox2, including
-                ' ReferenceLevelOn, read "On" rather than level names.
-                ListBox2.Items(i) = "On"
                 ComApp.CommandState.StartDefaultCommand()
             Next
 
@@ -303,8 +302,6 @@ ErrorHandler:
 
             ComApp.CadInputQueue.SendDataPoint(offset)
             ComApp.CommandState.StartDefaultCommand()
-            ' This limits the routine to the first attachment.
-            Exit For
         Next a
 
     End Function
@@ -339,7 +336,9 @@ ErrorHandler:
                 For i = 0 To (ListBox2.Items.Count - 1)
                     LevelSelected = ListBox2.Items(i)
                     AvailableLevels.Add(LevelSelected)
-                    ReferenceLevel.IsDisplayed = False
+                    For Each ReferenceLevel In a.Levels
+                        If LevelSelected = a.LogicalName & " " & """""" & ReferenceLevel.Name & """""" Then ReferenceLevel.IsDisplayed = False
+                    Next
 
                     ComApp.CadInputQueue.SendDataPoint(offset)
                     ComApp.CommandState.StartDefaultCommand()
@@ -347,8 +346,6 @@ ErrorHandler:
                 Next
             End If
 
-            ' Only the first attachment is handled.
-            Exit For
         Next a
 
     End Function

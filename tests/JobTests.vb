@@ -142,18 +142,18 @@ Public Class JobTests
         Click(window, "PictureBox4")
         Assert.Equal({"You must first select levels to process"}, Messages)
         Assert.Empty(History.ToString())
-        List(window, "ListBox2").Items.Add("A """"Walls""""")
+        List(window, "ListBox2").Items.AddRange({"A """"Walls""""", "B """"Roads"""""})
         Click(window, "PictureBox4")
-        Assert.Equal({"On"}, Items(window, "ListBox2"))
-        Dim point = "SendDataPoint 0,0,0", snap = "SendCommand CIVILMSTN SETSNAP  "
+        Assert.Equal({"A """"Walls""""", "B """"Roads"""""}, Items(window, "ListBox2"))
+        Dim point = "SendDataPoint 0,0,0", snap = "SendCommand CIVILMSTN SETSNAP  ", done = "StartDefaultCommand"
         Assert.Equal({
-            "IsDisplayed a.dgn Walls Off", "IsDisplayed a.dgn Doors Off", point, "StartDefaultCommand",
-            "SendCommand LEVEL SET DISPLAY ON file:A """"Walls""""", point, "StartDefaultCommand",
+            "IsDisplayed a.dgn Walls Off", "IsDisplayed a.dgn Doors Off", point, done, "IsDisplayed b.dgn Roads Off", point, done,
+            "SendCommand LEVEL SET DISPLAY ON file:A """"Walls""""", point, done, "SendCommand LEVEL SET DISPLAY ON file:B """"Roads""""", point, done,
             "SendKeyin place fence universe", snap, point, "SendCommand FENCE ICON", snap, point, snap, point,
             "SendReset", "SendCommand PLACE FENCE ICON", "SendCommand CHOOSE ELEMENT",
-            "IsDisplayed a.dgn Walls On", "IsDisplayed a.dgn Doors On",
-            "IsDisplayed a.dgn Unused Off", point, "StartDefaultCommand",
-            point, "SendCommand FileDesign", "SendCommand CHOOSE ELEMENT", "StartDefaultCommand"},
+            "IsDisplayed a.dgn Walls On", "IsDisplayed a.dgn Doors On", "IsDisplayed a.dgn Walls Off", point, done, point, done,
+            "IsDisplayed b.dgn Roads On", point, done, "IsDisplayed b.dgn Roads Off", point, done,
+            point, "SendCommand FileDesign", "SendCommand CHOOSE ELEMENT", done},
             History.ToString().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries))
     End Sub
 
