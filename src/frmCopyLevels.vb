@@ -6,8 +6,8 @@ Imports Bentley.MstnPlatformNET.InteropServices.Utilities
 
 Public Class frmCopyLevels
 
-    Public oFilePath As String
-    Public oFilePath2 As String
+    Public oSupportFolder As String
+    Public oDesignFolder As String
 
     Public strUserInput As String
     Public oReferenceName As String
@@ -33,15 +33,15 @@ Public Class frmCopyLevels
         ReDim strArray(0) ' set to one element
 
         'FILE INFO TO GET TO TEXT FILE
-        oFilePath = ComApp.ActiveWorkspace.ConfigurationVariableValue("_USTN_CONFIGURATION") & "Organization-Civil\PELTELIN\VBA\Support\"
-        oFilePath2 = ComApp.ActiveWorkspace.ConfigurationVariableValue("_DGNDIR")
+        oSupportFolder = ComApp.ActiveWorkspace.ConfigurationVariableValue("_USTN_CONFIGURATION") & "Organization-Civil\PELTELIN\VBA\Support\"
+        oDesignFolder = ComApp.ActiveWorkspace.ConfigurationVariableValue("_DGNDIR")
 
         ' The library is copied only when the drawing folder lacks it and the support folder has
         ' it. An existing copy in the drawing folder is never overwritten.
-        If FileIO.FileSystem.FileExists(oFilePath2 & "LevelList.mll") Then
+        If FileIO.FileSystem.FileExists(oDesignFolder & "LevelList.mll") Then
         Else
-            If FileIO.FileSystem.FileExists(oFilePath + "LevelList.mll") Then
-                FileCopy(oFilePath + "LevelList.mll", oFilePath2 & "LevelList.mll")
+            If FileIO.FileSystem.FileExists(oSupportFolder + "LevelList.mll") Then
+                FileCopy(oSupportFolder + "LevelList.mll", oDesignFolder & "LevelList.mll")
             End If
         End If
 
@@ -180,11 +180,11 @@ ErrorHandler:
         End If
 
         'WRITES THE LEVELS TO PROCESS TO THE TEXT FILE, ONE A LINE
-        IO.File.WriteAllLines(oFilePath2 & "LevelList.mll", ListBox2.Items.Cast(Of String))
+        IO.File.WriteAllLines(oDesignFolder & "LevelList.mll", ListBox2.Items.Cast(Of String))
     End Sub
 
     Private Sub cmdImport_Click(sender As Object, e As EventArgs) Handles cmdImport.Click
-        Dim LevelList As String = oFilePath2 & "LevelList.mll"
+        Dim LevelList As String = oDesignFolder & "LevelList.mll"
         If Not FileIO.FileSystem.FileExists(LevelList) Then
             MsgBox("The level list " & LevelList & " was not found.")
             Return
