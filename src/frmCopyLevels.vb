@@ -140,10 +140,10 @@ ErrorHandler:
 
         Else
             'Introduce a temporary selection list
-            Dim x As System.Collections.Generic.List(Of Object) = ListBox1.SelectedItems().Cast(Of Object).ToList()
+            Dim SelectedLevels As System.Collections.Generic.List(Of Object) = ListBox1.SelectedItems().Cast(Of Object).ToList()
             ' The selection is copied first because removing items changes SelectedItems while it
             ' is being walked.
-            For Each item In x
+            For Each item In SelectedLevels
                 'Add item to listbox2 and remove from listbox1
                 ListBox2.Items.Add(item)
                 ListBox1.Items.Remove(item)
@@ -157,8 +157,8 @@ ErrorHandler:
 
         Else
             'Introduce a temporary selection list
-            Dim x As System.Collections.Generic.List(Of Object) = ListBox2.SelectedItems().Cast(Of Object).ToList()
-            For Each item In x
+            Dim SelectedLevels As System.Collections.Generic.List(Of Object) = ListBox2.SelectedItems().Cast(Of Object).ToList()
+            For Each item In SelectedLevels
                 'Add item to listbox1 and remove from listbox2
                 ListBox1.Items.Add(item)
                 ListBox2.Items.Remove(item)
