@@ -294,7 +294,7 @@ ErrorHandler:
 
             For Each ReferenceLevel In a.Levels
                 ' Only levels in use in the attached model are hidden.
-                If ReferenceLevel.IsInUseWithinModel(CType(a, ModelReference)) Then
+                If ReferenceLevel.IsInUseWithinModel(a) Then
                     ReferenceLevel.IsDisplayed = False
 
                 End If
@@ -326,7 +326,7 @@ ErrorHandler:
             ReferenceModel = a.AttachModelName()
 
             For Each ReferenceLevel In a.Levels
-                If ReferenceLevel.IsInUseWithinModel(CType(a, ModelReference)) Then
+                If ReferenceLevel.IsInUseWithinModel(a) Then
                     ReferenceLevel.IsDisplayed = True
 
                 End If
