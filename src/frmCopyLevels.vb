@@ -201,11 +201,9 @@ ErrorHandler:
     ''' levels back on, then file the design.
     ''' </summary>
     Private Sub PictureBox4_Click(sender As Object, e As EventArgs) Handles PictureBox4.Click
-        Dim ReferenceLevel As Level
         Dim PointOrigin, offset As Point3d
         Dim i As Integer
         Dim LevelSelected As String
-        Dim AvailableLevels As New Collection
 
         If ComApp.ActiveModelReference.Attachments.Count < 1 Then
             MsgBox("There are no reference files attached to this design file.")
@@ -221,7 +219,6 @@ ErrorHandler:
 
             For i = 0 To (ListBox2.Items.Count - 1)
                 LevelSelected = ListBox2.Items(i)
-                AvailableLevels.Add(LevelSelected)
                 ComApp.CadInputQueue.SendCommand("LEVEL SET DISPLAY ON file:" + LevelSelected)
                 ' offset has not been assigned yet, so the point goes to the origin.
                 ComApp.CadInputQueue.SendDataPoint(offset)
@@ -278,19 +275,11 @@ ErrorHandler:
 
         Dim ReferenceLevel As Level
         Dim offset As Point3d
-        Dim i As Integer
-        Dim a As Attachment, m As ModelReference
-        Dim LevelSelected As String
-        Dim AvailableLevels As New Collection
-        Dim HiddenLevels As String
+        Dim a As Attachment
 
         For Each a In ComApp.ActiveModelReference.Attachments
 
             oReferenceName = a.LogicalName
-
-            'GETS MODEL NAME. THIS WILL BE THE NAME OF THE INITIAL MODEL 
-            Dim ReferenceModel As String
-            ReferenceModel = a.AttachModelName()
 
             For Each ReferenceLevel In a.Levels
                 ' Only levels in use in the attached model are hidden.
@@ -309,21 +298,14 @@ ErrorHandler:
     Private Function ReferenceLevelOn()
 
         Dim ReferenceLevel As Level
-        Dim PointOrigin, offset As Point3d
+        Dim offset As Point3d
         Dim i As Integer
-        Dim a As Attachment, m As ModelReference
+        Dim a As Attachment
         Dim LevelSelected As String
-        Dim LevelSet As String
-        Dim AvailableLevels As New Collection
-        Dim HiddenLevels As String
 
         For Each a In ComApp.ActiveModelReference.Attachments
 
             oReferenceName = a.LogicalName
-
-            'GETS MODEL NAME. THIS WILL BE THE NAME OF THE INITIAL MODEL 
-            Dim ReferenceModel As String
-            ReferenceModel = a.AttachModelName()
 
             For Each ReferenceLevel In a.Levels
                 If ReferenceLevel.IsInUseWithinModel(a) Then
@@ -335,7 +317,6 @@ ErrorHandler:
             If ChkBoxOff.Checked Then
                 For i = 0 To (ListBox2.Items.Count - 1)
                     LevelSelected = ListBox2.Items(i)
-                    AvailableLevels.Add(LevelSelected)
                     For Each ReferenceLevel In a.Levels
                         If LevelSelected = a.LogicalName & " " & """""" & ReferenceLevel.Name & """""" Then ReferenceLevel.IsDisplayed = False
                     Next
